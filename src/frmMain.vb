@@ -1,0 +1,3 @@
+'メイン画面
+Public Class frmMain
+End Class
