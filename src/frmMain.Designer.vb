@@ -26,12 +26,16 @@ Partial Class frmMain
         Me.cmbXAxis = New System.Windows.Forms.ComboBox()
         Me.btnStart = New System.Windows.Forms.Button()
         Me.btnStop = New System.Windows.Forms.Button()
+        Me.btnPrint = New System.Windows.Forms.Button()
         Me.picGraph = New System.Windows.Forms.PictureBox()
         Me.lblXTitle = New System.Windows.Forms.Label()
         Me.lblDataFirst = New System.Windows.Forms.Label()
         Me.lblDataLast = New System.Windows.Forms.Label()
         Me.lblDataCursor = New System.Windows.Forms.Label()
         Me.tmrMeas = New System.Windows.Forms.Timer(Me.components)
+        Me.dlgPageSetup = New System.Windows.Forms.PageSetupDialog()
+        Me.docPrint = New System.Drawing.Printing.PrintDocument()
+        Me.dlgPrintPreview = New System.Windows.Forms.PrintPreviewDialog()
         '
         'Label1
         '
@@ -112,6 +116,12 @@ Partial Class frmMain
         Me.btnStop.Size = New System.Drawing.Size(80, 25)
         Me.btnStop.Text = "停止"
         '
+        'btnPrint
+        '
+        Me.btnPrint.Location = New System.Drawing.Point(188, 45)
+        Me.btnPrint.Size = New System.Drawing.Size(80, 25)
+        Me.btnPrint.Text = "印刷"
+        '
         'picGraph
         '
         Me.picGraph.Location = New System.Drawing.Point(12, 80)
@@ -139,10 +149,14 @@ Partial Class frmMain
         Me.lblDataCursor.Location = New System.Drawing.Point(300, 50)
         Me.lblDataCursor.Size = New System.Drawing.Size(250, 20)
         '
+        'docPrint
+        '
+        Me.docPrint.DefaultPageSettings.Landscape = True
+        '
         'frmMain
         '
         Me.ClientSize = New System.Drawing.Size(784, 495)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.numID, Me.Label2, Me.numInterval, Me.cmbTmUnit, Me.cmbType, Me.chkAver, Me.numAverNum, Me.Label3, Me.cmbXAxis, Me.btnStart, Me.btnStop, Me.picGraph, Me.lblXTitle, Me.lblDataFirst, Me.lblDataLast, Me.lblDataCursor})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.numID, Me.Label2, Me.numInterval, Me.cmbTmUnit, Me.cmbType, Me.chkAver, Me.numAverNum, Me.Label3, Me.cmbXAxis, Me.btnStart, Me.btnStop, Me.btnPrint, Me.picGraph, Me.lblXTitle, Me.lblDataFirst, Me.lblDataLast, Me.lblDataCursor})
         Me.Text = "Pt100温度測定ユニット"
     End Sub
 
@@ -158,10 +172,14 @@ Partial Class frmMain
     Friend WithEvents cmbXAxis As System.Windows.Forms.ComboBox
     Friend WithEvents btnStart As System.Windows.Forms.Button
     Friend WithEvents btnStop As System.Windows.Forms.Button
+    Friend WithEvents btnPrint As System.Windows.Forms.Button
     Friend WithEvents picGraph As System.Windows.Forms.PictureBox
     Friend WithEvents lblXTitle As System.Windows.Forms.Label
     Friend WithEvents lblDataFirst As System.Windows.Forms.Label
     Friend WithEvents lblDataLast As System.Windows.Forms.Label
     Friend WithEvents lblDataCursor As System.Windows.Forms.Label
     Friend WithEvents tmrMeas As System.Windows.Forms.Timer
+    Friend WithEvents dlgPageSetup As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents docPrint As System.Drawing.Printing.PrintDocument
+    Friend WithEvents dlgPrintPreview As System.Windows.Forms.PrintPreviewDialog
 End Class

@@ -197,4 +197,19 @@ Public Class frmMain
         DrawGraph()
         ShowLabels()
     End Sub
+
+    '印刷（ページ設定のOKで印刷）
+    Private Sub btnPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrint.Click
+        PrintSetGraphImage(picGraph.Image, CSng(picGraph.Image.Width / picGraph.Image.Height))
+        PrintSetting(dlgPageSetup, docPrint, dlgPrintPreview)
+    End Sub
+
+    '印刷ページ（用紙の幅と高さを1/100インチからmmに）
+    Private Sub docPrint_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs) Handles docPrint.PrintPage
+        Dim sz As Printing.PaperSize = e.PageSettings.PaperSize
+
+        mPrPaperW = CSng(If(e.PageSettings.Landscape, sz.Height, sz.Width) * 0.254)
+        mPrPaperH = CSng(If(e.PageSettings.Landscape, sz.Width, sz.Height) * 0.254)
+        PrintMeasGraph(e)
+    End Sub
 End Class

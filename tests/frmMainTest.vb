@@ -104,4 +104,34 @@ Public Class frmMainTest
         Assert.False(frm.tmrMeas.Enabled)
         Assert.True(frm.btnStart.Enabled)
     End Sub
+
+    <Fact>
+    Public Sub PrintDrawsTheGraphAtItsPlaceOnThePage()
+        StartMeas("100 138.5055 119.397", 1, 20, 0, 1)
+        WaitAndStop(3)
+        CloseDialogLater()
+        frm.btnPrint.PerformClick()     'ページ設定はキャンセル（グラフは渡される）
+        Dim ctl As New Printing.PreviewPrintController
+        frm.docPrint.PrintController = ctl
+        frm.docPrint.Print()
+        Dim page As Bitmap = CType(ctl.GetPreviewPageInfo()(0).Image, Bitmap)
+
+        'A4横：グラフは左37mm,上60mm,223x112mm（画像760x380の枠は10pixel内側）
+        Assert.Equal(297, CInt(UnitPT.mPrPaperW))
+        Dim px As Single = Graphics.FromImage(page).DpiX / 25.4F
+        Dim left As Integer = page.Width, top As Integer = page.Height, bottom As Integer = 0
+        For y As Integer = 0 To page.Height - 1
+            For x As Integer = 0 To page.Width - 1
+                Dim c As Color = page.GetPixel(x, y)
+                If c.B > 128 AndAlso c.R < 128 Then    'データの線（青）
+                    left = Math.Min(left, x)
+                    top = Math.Min(top, y)
+                    bottom = Math.Max(bottom, y)
+                End If
+            Next
+        Next
+        Assert.InRange(left / px, 37 + 10 * 223 / 760.0F - 1, 37 + 10 * 223 / 760.0F + 1)
+        Assert.InRange(top / px, 60 + 10 * 112 / 380.0F - 1, 60 + 10 * 112 / 380.0F + 1)
+        Assert.InRange(bottom / px, 60 + 370 * 112 / 380.0F - 1, 60 + 370 * 112 / 380.0F + 1)
+    End Sub
 End Class
