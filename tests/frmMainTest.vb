@@ -1,5 +1,3 @@
-Imports System.IO
-
 'frmMain の既定のインスタンス（mdlPrint が読むもの）で,測定ユニットのスタブとテストが書くセンサーファイルを使うテスト
 Public Class frmMainTest
     Private ReadOnly frm As UnitPT.frmMain = UnitPT.My.Forms.frmMain
@@ -7,7 +5,7 @@ Public Class frmMainTest
     'センサーファイル（抵抗値 Ω）を書き,設定して測定開始
     Private Sub StartMeas(ByVal ohms As String, ByVal tmUnit As Integer, ByVal interval As Integer, ByVal type As Integer, ByVal averNum As Integer)
         Dim path As String = IO.Path.GetTempFileName()
-        File.WriteAllText(path, ohms.Replace(" ", vbLf))
+        IO.File.WriteAllText(path, ohms.Replace(" ", vbLf))
         Environment.SetEnvironmentVariable("TUSBSPT_INPUT", path)
         frm.Show()
         frm.cmbXAxis.SelectedIndex = 0
