@@ -237,16 +237,16 @@ Module mdlPrint
         StrPrint = frmMain.lblDataLast.Text
         ' Trimmed so that padding does not widen the shift below.
         StrPrint = StrPrint.Trim
-        Dim Legsnb As Integer
+        Dim shiftX As Integer
         If grXAxisflg = 0 Then
             pointX = pointX - 20
         Else
             ' Shifts the last value left by its length: 10 characters give 5, rounded up to 6,
             ' times 4 = 24 mm, so it starts at 186 mm.
-            Legsnb = StrPrint.Length \ 2
-            If Legsnb Mod 2 <> 0 Then Legsnb = Legsnb + 1
-            Legsnb = (Legsnb * 4)
-            pointX = pointX - Legsnb
+            shiftX = StrPrint.Length \ 2
+            If shiftX Mod 2 <> 0 Then shiftX = shiftX + 1
+            shiftX = (shiftX * 4)
+            pointX = pointX - shiftX
         End If
         mGr.DrawString(StrPrint, gPrFont10R, brush, pointX, pointY)
 
