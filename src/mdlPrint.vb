@@ -196,19 +196,19 @@ Module mdlPrint
     '印刷グラフ内にx軸,y軸つタイトル,測定時間を描画
     Private Sub PrintMeasTime(ByVal xx As Integer, ByVal yy As Integer, ByVal ww As Integer, ByVal hh As Integer)
         Dim brush As New SolidBrush(Color.Black)
-        Dim strStart As String = "", StrPrint As String
+        Dim strYTitle As String = "", StrPrint As String
 
         Dim pointX As Integer, pointY As Integer
 
         'Y軸タイトル
         If gMeasMainData.measType = True Then
-            strStart = "Ω"
+            strYTitle = "Ω"
         Else
-            strStart = "℃"
+            strYTitle = "℃"
         End If
         pointX = xx + 1
         pointY = yy + 1
-        mGr.DrawString(strStart, gPrFont10R, brush, pointX, pointY)
+        mGr.DrawString(strYTitle, gPrFont10R, brush, pointX, pointY)
 
         'x軸タイトル
         pointY = yy + hh + 1
